@@ -57,7 +57,7 @@ Public Class Frmmain
     End Sub
 
     Private Sub PaintHorizontalSurface(ByVal sender As Object, ByVal e As PaintEventArgs)
-        Dim brush As New SolidBrush(Color.FromArgb(Opacity * 2.5, DeductMinZero(GlassColor.R, 50), DeductMinZero(GlassColor.G, 50), DeductMinZero(GlassColor.B, 50)))
+        Dim brush As New SolidBrush(Color.FromArgb(CheckOpacity(Opacity * 2.5), DeductMinZero(GlassColor.R, 50), DeductMinZero(GlassColor.G, 50), DeductMinZero(GlassColor.B, 50)))
         With e.Graphics
             ' Only the lower third is filled: with a 152 px height, the top 100.32 px are
             ' excluded.
@@ -104,7 +104,7 @@ Public Class Frmmain
 
 
 
-        e.Graphics.ExcludeClip(OuterRegion)
+        e.Graphics.IntersectClip(InnerRegion)
         e.Graphics.FillEllipse(brush, rect)
         e.Graphics.ResetClip()
     End Sub
@@ -161,8 +161,7 @@ Public Class Frmmain
     <Browsable(False)> _
     Public ReadOnly Property OuterRegion() As Region
         Get
-            ' XOR with the client rectangle leaves the area outside the rounded surface, which
-            ' keeps the light spot out of the corners.
+            ' XOR with the client rectangle leaves the area outside the rounded surface.
             Dim reg As New Region(RoundSurface)
             reg.Xor(ClientRectangle)
             Return reg
@@ -186,7 +185,7 @@ Public Class Frmmain
     ''' <summary>
     ''' Color.FromArgb throws on components outside 0..255, so alpha values are clamped here first.
     ''' </summary>
-    Public Function CheckOpacity(ByVal Value As Integer) As Integer
+    Public Shared Function CheckOpacity(ByVal Value As Integer) As Integer
         If Value > 255 Then
             Return 255
         ElseIf Value < 0 Then
@@ -198,7 +197,7 @@ Public Class Frmmain
     ''' <summary>
     ''' Darkens one colour channel by Deduction, floored at 0: 30 minus 50 gives 0.
     ''' </summary>
-    Public Function DeductMinZero(ByVal Value As Integer, ByVal Deduction As Integer) As Integer
+    Public Shared Function DeductMinZero(ByVal Value As Integer, ByVal Deduction As Integer) As Integer
         If Value - Deduction < 0 Then
             Return 0
         Else
@@ -229,7 +228,7 @@ Public Class Frmmain
     ''' Corners is drawn as two lines meeting at the corner point, so the outline stays continuous.
     ''' The figure runs clockwise from the top left.
     ''' </summary>
-    Public Function RoundCorners(ByVal Rectangle As RectangleF, Optional ByVal Radius As Integer = 5, Optional ByVal Corners As Corner = Corner.All) As Drawing2D.GraphicsPath
+    Public Shared Function RoundCorners(ByVal Rectangle As RectangleF, Optional ByVal Radius As Integer = 5, Optional ByVal Corners As Corner = Corner.All) As Drawing2D.GraphicsPath
         Dim path As New Drawing2D.GraphicsPath()
 
         Dim X As Single = Rectangle.X
@@ -381,7 +380,8 @@ Public Class Frmmain
 
 
     Private Sub Frmmain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-
+        PaintBackgoundSurface(sender, e)
+        PaintBorder(sender, e)
     End Sub
 
     ''' <summary>
