@@ -46,6 +46,12 @@ Public Class InterfaceStatistics
         On Error Resume Next
         If ni IsNot Nothing Then
             Stats = ni.GetIPv4Statistics
+            ' The first tick only takes the counters, so their whole count is not read as one sample.
+            If Not startfirst Then
+                lastbyteReceived = Stats.BytesReceived
+                lastbyteSent = Stats.BytesSent
+                startfirst = True
+            End If
 
             ' Math.Abs keeps the difference non-negative if the counter goes down.
             Dim differenceByteReceived As Long = Math.Abs(Stats.BytesReceived - lastbyteReceived)

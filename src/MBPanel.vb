@@ -37,6 +37,7 @@ Public Class MBPanel
         Dim BandBrush As New SolidBrush(Color.FromArgb(Frmmain.CheckOpacity(Opacity * 0.5), GlassColor))
         e.Graphics.FillPath(BandBrush, CreateReflectiveBand(0.1, 0.5, 0.15))
         e.Graphics.FillPath(BandBrush, CreateReflectiveBand(0.4, 0.8, 0.1))
+        BandBrush.Dispose()
 
         ' Light spot, a circle centred on (2, 2), kept inside the rounded surface.
         Dim LightSize As Single = EffectiveBounds.Height * 0.75F
@@ -49,11 +50,15 @@ Public Class MBPanel
         e.Graphics.IntersectClip(New Region(RoundSurface))
         e.Graphics.FillEllipse(LightBrush, LightBounds)
         e.Graphics.ResetClip()
+        LightBrush.Dispose()
+        LightPath.Dispose()
 
         If _BorderStyle = MBBorderStyle.Rounded Then
             e.Graphics.DrawPath(New Pen(Color.FromArgb(200, 255, 255, 255), 0.5F), RoundSurface)
             e.Graphics.DrawPath(New Pen(Color.FromArgb(255, 0, 0, 0), 0.5F), RoundSurfaceInner)
         End If
+        RoundSurface.Dispose()
+        RoundSurfaceInner.Dispose()
     End Sub
 
     ''' <summary>

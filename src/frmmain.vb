@@ -35,6 +35,7 @@ Public Class Frmmain
         Dim rectBrush As New SolidBrush(Color.FromArgb(CheckOpacity(Opacity), GlassColor.R, GlassColor.G, GlassColor.B))
 
         e.Graphics.FillPath(rectBrush, RoundSurface)
+        rectBrush.Dispose()
 
         PaintHorizontalSurface(sender, e)
         PaintGlowSurface(sender, e)
@@ -53,6 +54,9 @@ Public Class Frmmain
         e.Graphics.FillPath(brush, band1)
 
         e.Graphics.FillPath(brush, band2)
+        brush.Dispose()
+        band1.Dispose()
+        band2.Dispose()
 
     End Sub
 
@@ -65,10 +69,12 @@ Public Class Frmmain
             .FillPath(brush, RoundSurface)
             .ResetClip()
         End With
+        brush.Dispose()
     End Sub
     Private Sub PaintGlowSurface(ByVal sender As Object, ByVal e As PaintEventArgs)
         Dim brush As New Drawing2D.LinearGradientBrush(ClientRectangle, Color.FromArgb(0, DeductMinZero(GlassColor.R, 50), DeductMinZero(GlassColor.G, 50), DeductMinZero(GlassColor.B, 50)), Color.FromArgb(CheckOpacity(Opacity * 2.5), GlassColor.R, GlassColor.G, GlassColor.B), Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillPath(brush, RoundSurfaceInner)
+        brush.Dispose()
 
     End Sub
 
@@ -107,6 +113,8 @@ Public Class Frmmain
         e.Graphics.IntersectClip(InnerRegion)
         e.Graphics.FillEllipse(brush, rect)
         e.Graphics.ResetClip()
+        brush.Dispose()
+        path.Dispose()
     End Sub
 
     Private Function GetLightBounds(ByVal Size As Single) As RectangleF

@@ -64,6 +64,8 @@ Public Class FrmmainTests
             Dim selected As InterfaceStatistics = f.TabControl1.TabPages(0).Controls(0)
             selected.ni = nic
             InterfaceStatisticsTests.Tick(selected)
+            nic.SetBytes(10000, 600)
+            InterfaceStatisticsTests.Tick(selected)
             Assert.Equal(InterfaceStatistics.FormatFileSize(50000), f.ToolStripStatusLabel4.Text)
             Assert.Equal(InterfaceStatistics.FormatFileSize(3000), f.ToolStripStatusLabel2.Text)
         End Using

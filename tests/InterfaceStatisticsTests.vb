@@ -60,18 +60,21 @@ Public Class InterfaceStatisticsTests
             Dim reports As New List(Of String)
             AddHandler control.XchangeX, Sub(iam, sent, received) reports.AddRange({sent, received})
 
-            nic.SetBytes(1000, 400)
+            ' The first tick only takes the counters.
+            nic.SetBytes(9000, 9000)
+            Tick(control)
+            nic.SetBytes(10000, 9400)
             Tick(control)
             ' With no stored sample yet the peak rounds up to 1.
             Assert.Equal(100000.0, control.Tracker1.Value)
             Assert.Equal(40000.0, control.Tracker2.Value)
 
-            nic.SetBytes(1600, 700)
+            nic.SetBytes(10600, 9700)
             Tick(control)
             ' 600 of the peak 1000 rounded up to 2000; 300 of 400 rounded up to 500.
             Assert.Equal(30.0, control.Tracker1.Value)
             Assert.Equal(60.0, control.Tracker2.Value)
-            Assert.Equal({InterfaceStatistics.FormatFileSize(4000), InterfaceStatistics.FormatFileSize(10000),
+            Assert.Equal({"0 b", "0 b", InterfaceStatistics.FormatFileSize(4000), InterfaceStatistics.FormatFileSize(10000),
                           InterfaceStatistics.FormatFileSize(3000), InterfaceStatistics.FormatFileSize(6000)}, reports)
         End Using
     End Sub
