@@ -232,7 +232,7 @@ Public Class Frmmain
         AllBottom = 12
     End Enum
     ''' <summary>
-    ''' Diameter holds the radius: each arc is drawn in a 2 * Diameter square. A corner left out of
+    ''' Each arc is drawn in a 2 * Radius square. A corner left out of
     ''' Corners is drawn as two lines meeting at the corner point, so the outline stays continuous.
     ''' The figure runs clockwise from the top left.
     ''' </summary>
@@ -243,43 +243,42 @@ Public Class Frmmain
         Dim Y As Single = Rectangle.Y
         Dim Width As Single = Rectangle.Width
         Dim Height As Single = Rectangle.Height
-        Dim Diameter As Integer = Radius
 
         path.StartFigure()
         If (Corners And Corner.TopLeft) <> 0 Then
-            path.AddArc(New RectangleF(X, Y, 2 * Diameter, 2 * Diameter), 180, 90)
+            path.AddArc(New RectangleF(X, Y, 2 * Radius, 2 * Radius), 180, 90)
         Else
-            path.AddLine(New PointF(X, Y + Diameter), New PointF(X, Y))
-            path.AddLine(New PointF(X, Y), New PointF(X + Diameter, Y))
+            path.AddLine(New PointF(X, Y + Radius), New PointF(X, Y))
+            path.AddLine(New PointF(X, Y), New PointF(X + Radius, Y))
         End If
 
-        path.AddLine(New PointF(X + Diameter, Y), New PointF(X + Width - Diameter, Y))
+        path.AddLine(New PointF(X + Radius, Y), New PointF(X + Width - Radius, Y))
         If (Corners And Corner.TopRight) <> 0 Then
-            path.AddArc(New RectangleF(X + Width - 2 * Diameter, Y, 2 * Diameter, 2 * Diameter), 270, 90)
+            path.AddArc(New RectangleF(X + Width - 2 * Radius, Y, 2 * Radius, 2 * Radius), 270, 90)
         Else
-            path.AddLine(New PointF(X + Width - Diameter, Y), New PointF(X + Width, Y))
-            path.AddLine(New PointF(X + Width, Y), New PointF(X + Width, Y + Diameter))
+            path.AddLine(New PointF(X + Width - Radius, Y), New PointF(X + Width, Y))
+            path.AddLine(New PointF(X + Width, Y), New PointF(X + Width, Y + Radius))
         End If
 
-        path.AddLine(New PointF(X + Width, Y + Diameter), New PointF(X + Width, Y + Height - Diameter))
+        path.AddLine(New PointF(X + Width, Y + Radius), New PointF(X + Width, Y + Height - Radius))
 
         If (Corners And Corner.BottomRight) <> 0 Then
-            path.AddArc(New RectangleF(X + Width - 2 * Diameter, Y + Height - 2 * Diameter, 2 * Diameter, 2 * Diameter), 0, 90)
+            path.AddArc(New RectangleF(X + Width - 2 * Radius, Y + Height - 2 * Radius, 2 * Radius, 2 * Radius), 0, 90)
         Else
-            path.AddLine(New PointF(X + Width, Y + Height - Diameter), New PointF(X + Width, Y + Height))
-            path.AddLine(New PointF(X + Width, Y + Height), New PointF(X + Width - Diameter, Y + Height))
+            path.AddLine(New PointF(X + Width, Y + Height - Radius), New PointF(X + Width, Y + Height))
+            path.AddLine(New PointF(X + Width, Y + Height), New PointF(X + Width - Radius, Y + Height))
         End If
 
-        path.AddLine(New PointF(X + Width - Diameter, Y + Height), New PointF(X + Diameter, Y + Height))
+        path.AddLine(New PointF(X + Width - Radius, Y + Height), New PointF(X + Radius, Y + Height))
 
         If (Corners And Corner.BottomLeft) <> 0 Then
-            path.AddArc(New RectangleF(X, Y + Height - 2 * Diameter, 2 * Diameter, 2 * Diameter), 90, 90)
+            path.AddArc(New RectangleF(X, Y + Height - 2 * Radius, 2 * Radius, 2 * Radius), 90, 90)
         Else
-            path.AddLine(New PointF(X + Diameter, Y + Height), New PointF(X, Y + Height))
-            path.AddLine(New PointF(X, Y + Height), New PointF(X, Y + Height - Diameter))
+            path.AddLine(New PointF(X + Radius, Y + Height), New PointF(X, Y + Height))
+            path.AddLine(New PointF(X, Y + Height), New PointF(X, Y + Height - Radius))
         End If
 
-        path.AddLine(New PointF(X, Y + Height - Diameter), New PointF(X, Y + Diameter))
+        path.AddLine(New PointF(X, Y + Height - Radius), New PointF(X, Y + Radius))
 
         path.CloseFigure()
 
