@@ -304,7 +304,7 @@ Public Class Frmmain
             MyTab.Text = nic.Name
             Dim MyCntrl As New InterfaceStatistics
             MyCntrl.ni = nic
-            MyCntrl.Anchor = CType(((AnchorStyles.Top Or AnchorStyles.Left) Or AnchorStyles.Right), AnchorStyles)
+            MyCntrl.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
             MyCntrl.Top = 0
 
             AddHandler MyCntrl.XchangeX, AddressOf xchangex
@@ -366,15 +366,10 @@ Public Class Frmmain
 
     Private Sub MbPanel1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MbPanel1.MouseMove, Label1.MouseMove
         If IsFormBeingDragged Then
-            Dim temp As Point
-
             ' e.X and e.Y are relative to the control that took the mouse down, which keeps the
             ' mouse while the button is held. Grabbing at x 40 and moving to 45 shifts the form 5
             ' px right, which brings the cursor back to 40 in control coordinates.
-            temp.X = Me.Location.X + (e.X - MouseDownX)
-            temp.Y = Me.Location.Y + (e.Y - MouseDownY)
-            Me.Location = temp
-            temp = Nothing
+            Me.Location = New Point(Me.Location.X + (e.X - MouseDownX), Me.Location.Y + (e.Y - MouseDownY))
         End If
     End Sub
 
@@ -414,7 +409,7 @@ Public Class Frmmain
         ' Only the selected tab's control updates the status labels. Figures from other adapters
         ' are dropped, so after a tab change the labels keep the old values until the newly
         ' selected control reports.
-        If CType(Iam.Parent, TabPage) Is Me.TabControl1.SelectedTab Then
+        If Iam.Parent Is Me.TabControl1.SelectedTab Then
             ToolStripStatusLabel2.Text = sent
             ToolStripStatusLabel4.Text = received
         End If
