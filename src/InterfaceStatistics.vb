@@ -131,19 +131,19 @@ Public Class InterfaceStatistics
         Return get_Min(MinByte)
     End Function
     Public Function get_Max(ByVal i As Integer) As Integer
-        Dim byte1 As String = i
+        Dim Digits As String = i
         ' Rounds up to the next step of the leading digit, e.g. 3456 gives (3+1)*1000 = 4000, and
         ' 0 gives 1, so the divisor for the trackers is never zero.
-        byte1 = (CInt(Mid(byte1, 1, 1)) + 1) * (10 ^ (Len(byte1) - 1))
-        Return CInt(byte1)
+        Digits = (CInt(Mid(Digits, 1, 1)) + 1) * (10 ^ (Len(Digits) - 1))
+        Return CInt(Digits)
     End Function
     Public Function get_Min(ByVal i As Integer)
-        Dim byte1 As String = i
+        Dim Digits As String = i
         ' Rounds down to the leading digit, e.g. 3456 gives 3000; anything above 7000000 comes
         ' back as 0.
-        byte1 = (CInt(Mid(byte1, 1, 1))) * (10 ^ (Len(byte1) - 1))
-        If CInt(byte1) > 7000000 Then Return 0
-        Return CInt(byte1)
+        Digits = (CInt(Mid(Digits, 1, 1))) * (10 ^ (Len(Digits) - 1))
+        If CInt(Digits) > 7000000 Then Return 0
+        Return CInt(Digits)
     End Function
 
     Private Sub InterfaceStatistics_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed
